@@ -60,7 +60,7 @@ Public Class frmDati
     End Sub
     '----------
 
-    Private Declare Function DestroyIcon Lib "user32" Alias "DestroyIcon" (ByVal hIcon As Integer) As Integer
+    Private Declare Function DestroyIcon Lib "user32" Alias "DestroyIcon" (ByVal hIcon As IntPtr) As Integer
 
     Private tDecrementa As Threading.Thread
 
@@ -146,6 +146,7 @@ Public Class frmDati
             miVisualizzaIconaCPU.Checked = .VisualizzaIconaCPU
             miVisualizzaIconaRAM.Checked = .VisualizzaIconaRAM
             miSempreInPrimoPiano.Checked = .SempreInPrimoPiano
+            Me.TopMost = .SempreInPrimoPiano
 
             miLogCPU.Checked = .LogCPU
             miLogRAM.Checked = .LogRAM
@@ -312,7 +313,7 @@ Public Class frmDati
             Case DatoDaVisualizzare.RAM
                 niRAM.Icon = Drawing.Icon.FromHandle(IconHandle)
         End Select
-        DestroyIcon(IconHandle.ToInt32)
+        DestroyIcon(IconHandle)
 
         CPUFont.Dispose()
         Sfumatura.Dispose()

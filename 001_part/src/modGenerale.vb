@@ -31,7 +31,16 @@ Friend Module modGenerale
         App = New frmDati
         ' ThreadException only covers the message loop started here. Once handled, the program
         ' keeps running after logging.
-        Application.Run(App)
+        ' Mono's timers raise their errors out of the message loop instead of to ThreadException, so
+        ' they are handed to it here and the loop goes on.
+        Do
+            Try
+                Application.Run(App)
+                Exit Do
+            Catch ex As Exception
+                Application.OnThreadException(ex)
+            End Try
+        Loop
     End Sub
 
     ' Gestore delle eccezioni non gestite nei thread.

@@ -1,0 +1,17 @@
+Imports SYVERIO.Encoding
+
+Public Class ProvaBase64
+
+    <Fact>
+    Public Sub UnTestoTornaUgualeDopoCodificaEDecodifica()
+        Dim Codificato As String = Base64.StringToBase64("Monitor CPU-RAM")
+        Assert.Equal("TW9uaXRvciBDUFUtUkFN", Codificato)
+        Assert.Equal("Monitor CPU-RAM", Base64.Base64ToString(Codificato))
+    End Sub
+
+    <Fact>
+    Public Sub UnTestoNonBase64SollevaFormatException()
+        Assert.Throws(Of FormatException)(Function() Base64.Base64ToString("non è base64!"))
+    End Sub
+
+End Class
