@@ -150,6 +150,10 @@ Public Class frmDati
 
             miLogCPU.Checked = .LogCPU
             miLogRAM.Checked = .LogRAM
+
+            ' The CPU icon is first drawn here, on the window's thread: under Mono a tray icon's
+            ' window belongs to the thread that first gives it an icon, and the animation threads end.
+            If .VisualizzaIconaCPU Then VisualizzaGrafico(PercentualeCPUVisualizzataAttuale, DatoDaVisualizzare.CPU)
         End With
 
         ' The timers start only after RAMTotale has been summed, because tmrRAM_Tick divides by
@@ -345,6 +349,7 @@ Public Class frmDati
         miVisualizzaIconaCPU.Checked = Not miVisualizzaIconaCPU.Checked
 
         If miVisualizzaIconaCPU.Checked Then
+            VisualizzaGrafico(PercentualeCPUVisualizzataAttuale, DatoDaVisualizzare.CPU)
             Configurazione.VisualizzaIconaCPU = True
         Else
             ' Clearing the icon leaves the tray entry empty until the option is turned back on.

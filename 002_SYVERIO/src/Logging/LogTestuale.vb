@@ -65,10 +65,10 @@ Public Class LogTestuale
       Dim Contenuto As String = r.ReadToEnd
       r.Close()
       Kill(m_Nome)
-      ' The seek can land mid-line, so everything up to and including the first CrLf is dropped
-      ' and the log resumes on a whole line. If there is no CrLf, IndexOf returns -1 and only the
-      ' first character is dropped.
-      Contenuto = Right(Contenuto, Contenuto.Length - (Contenuto.IndexOf(ControlChars.CrLf) + ControlChars.CrLf.Length))
+      ' The seek can land mid-line, so everything up to and including the first line end
+      ' (WriteLine's, Environment.NewLine) is dropped and the log resumes on a whole line. If there
+      ' is none, IndexOf returns -1 and at most the first character is dropped.
+      Contenuto = Right(Contenuto, Contenuto.Length - (Contenuto.IndexOf(Environment.NewLine) + Environment.NewLine.Length))
       Dim wFinale As New IO.StreamWriter(m_Nome, True)
       If m_Intestazione <> vbNullChar Then
         wFinale.WriteLine(m_Intestazione)
