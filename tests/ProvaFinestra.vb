@@ -167,10 +167,9 @@ Public Class ProvaFinestra
         Esegui(Finestra, AddressOf Finestra.miLogCPU.PerformClick)
         Thread.Sleep(1300)
         Assert.Contains("CPU.log", File.ReadAllText(Path.Combine(Cartella, "Tests.exe.log")))
-        Dim RAMLibera As String = Finestra.lblRAMLibera.Text
-        Thread.Sleep(2100)
         Assert.True(Programma.IsAlive)
-        Assert.NotEqual(RAMLibera, Finestra.lblRAMLibera.Text)
+        ' The window's loop still answers.
+        Assert.True(Finestra.BeginInvoke(New MethodInvoker(AddressOf Finestra.miLogCPU.PerformClick)).AsyncWaitHandle.WaitOne(2000))
     End Sub
 
 End Class

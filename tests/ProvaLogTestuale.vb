@@ -2,14 +2,9 @@ Imports System.IO
 Imports SYVERIO.Logging
 
 Public Class ProvaLogTestuale
-    Implements IDisposable
+    Inherits ProvaInCartella
 
-    Private ReadOnly Cartella As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())).FullName
     Private ReadOnly NomeLog As String = Path.Combine(Cartella, "prova.log")
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(Cartella, True)
-    End Sub
 
     <Fact>
     Public Sub UnaRigaPortaDataOraETesto()

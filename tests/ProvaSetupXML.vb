@@ -2,14 +2,9 @@ Imports System.IO
 Imports SYVERIO.Applicazioni
 
 Public Class ProvaSetupXML
-    Implements IDisposable
+    Inherits ProvaInCartella
 
-    Private ReadOnly Cartella As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())).FullName
     Private ReadOnly Programma As String = Path.Combine(Cartella, "prog.exe")
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(Cartella, True)
-    End Sub
 
     <Fact>
     Public Sub UnaChiaveScrittaSiRilegge()

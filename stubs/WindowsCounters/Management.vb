@@ -4,17 +4,11 @@ Namespace System.Management
 
     Public Class ObjectQuery
 
-        Private ReadOnly m_Testo As String
+        Friend ReadOnly Testo As String
 
         Public Sub New(ByVal QueryString As String)
-            m_Testo = QueryString
+            Testo = QueryString
         End Sub
-
-        Public ReadOnly Property QueryString() As String
-            Get
-                Return m_Testo
-            End Get
-        End Property
 
     End Class
 
@@ -31,8 +25,8 @@ Namespace System.Management
         ''' The machine's memory answers as one module whose Capacity is MemTotal in bytes.
         ''' </summary>
         Public Function [Get]() As ManagementObject()
-            If String.Compare(m_Query.QueryString, "select * from Win32_PhysicalMemory", True) <> 0 Then
-                Throw New Global.System.NotSupportedException(m_Query.QueryString)
+            If String.Compare(m_Query.Testo, "select * from Win32_PhysicalMemory", True) <> 0 Then
+                Throw New Global.System.NotSupportedException(m_Query.Testo)
             End If
             Dim Modulo As New ManagementObject
             Modulo.Proprieta("Capacity") = LeggiMeminfo("MemTotal")
