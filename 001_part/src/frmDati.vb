@@ -349,6 +349,7 @@ Public Class frmDati
         miVisualizzaIconaCPU.Checked = Not miVisualizzaIconaCPU.Checked
 
         If miVisualizzaIconaCPU.Checked Then
+            ' Drawn at once, on the window's thread, as in frmDati_Load.
             VisualizzaGrafico(PercentualeCPUVisualizzataAttuale, DatoDaVisualizzare.CPU)
             Configurazione.VisualizzaIconaCPU = True
         Else
