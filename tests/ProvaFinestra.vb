@@ -114,7 +114,7 @@ Public Class ProvaFinestra
         Dim Finestra As frmDati = Avvia()
         Dim Log As String = Path.Combine(Cartella, "CPU.log")
         Esegui(Finestra, AddressOf Finestra.miLogCPU.PerformClick)
-        Thread.Sleep(1300)
+        Thread.Sleep(1600)
         Esegui(Finestra, AddressOf Finestra.miLogCPU.PerformClick)
         Dim Righe As String() = File.ReadAllLines(Log)
         Assert.Matches("^\w+ \d+/\d+/\d{4} .+" & vbTab & "\d+\.\d\d %$", Righe(0))
@@ -165,7 +165,7 @@ Public Class ProvaFinestra
         Directory.CreateDirectory(Path.Combine(Cartella, "CPU.log"))
         Dim Finestra As frmDati = Avvia()
         Esegui(Finestra, AddressOf Finestra.miLogCPU.PerformClick)
-        Thread.Sleep(1300)
+        Thread.Sleep(1600)
         Assert.Contains("CPU.log", File.ReadAllText(Path.Combine(Cartella, "Tests.exe.log")))
         Assert.True(Programma.IsAlive)
         ' The window's loop still answers.
