@@ -7,6 +7,7 @@ Public Class ProvaBase64
         Dim Codificato As String = Base64.StringToBase64("Monitor CPU-RAM")
         Assert.Equal("TW9uaXRvciBDUFUtUkFN", Codificato)
         Assert.Equal("Monitor CPU-RAM", Base64.Base64ToString(Codificato))
+        Assert.Equal("perché più", Base64.Base64ToString(Base64.StringToBase64("perché più")))
     End Sub
 
     <Fact>

@@ -34,6 +34,17 @@ Public Class ProvaSetupXML
     End Sub
 
     <Fact>
+    Public Sub UnNomeConApostrofiEVirgoletteSiScriveRileggeEdElimina()
+        Dim Setup As New SetupXML(Programma)
+        Setup.ScriviChiave("Generale.D'Angelo", "L'ultima", "x")
+        Setup.ScriviChiave("Generale.D'Angelo", "Detta ""l'altra""", "y")
+        Setup.EliminaChiave("Generale.D'Angelo", "L'ultima")
+        Setup = New SetupXML(Programma)
+        Assert.Equal(String.Empty, Setup.LeggiChiave("Generale.D'Angelo", "L'ultima"))
+        Assert.Equal("y", Setup.LeggiChiave("Generale.D'Angelo", "Detta ""l'altra"""))
+    End Sub
+
+    <Fact>
     Public Sub UnaChiaveEliminataSparisceDalFile()
         Dim Setup As New SetupXML(Programma)
         Setup.ScriviChiave("A", "Chiave", "x")

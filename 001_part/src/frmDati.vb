@@ -162,7 +162,8 @@ Public Class frmDati
         tmrRAM.Enabled = True
 
         _Mos.Dispose()
-        _Moc.Dispose()
+        ' With no memory modules reported the loop never ran and there is no last one to dispose.
+        If _Moc IsNot Nothing Then _Moc.Dispose()
     End Sub
 
     Private Sub tmrCPU_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrCPU.Tick
@@ -298,7 +299,8 @@ Public Class frmDati
         Dim PercentualeBarre As Byte = Percentuale / (100 / (DimesioneImmagine - 2))
 
         'Riquadri non carichi
-        g.FillRectangle(New SolidBrush(CPUColoreDisIntegro), _
+        Dim PennelloDisIntegro As New SolidBrush(CPUColoreDisIntegro)
+        g.FillRectangle(PennelloDisIntegro, _
                         New Rectangle(1, 1, 14, 14 - PercentualeBarre))
 
         Dim Lettera As Char
@@ -321,6 +323,7 @@ Public Class frmDati
 
         CPUFont.Dispose()
         Sfumatura.Dispose()
+        PennelloDisIntegro.Dispose()
         Img.Dispose()
         g.Dispose()
     End Sub

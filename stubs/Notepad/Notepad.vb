@@ -9,7 +9,7 @@ Module Notepad
         Testo.ScrollBars = ScrollBars.Both
         Testo.WordWrap = False
         Testo.Dock = DockStyle.Fill
-        Testo.Text = IO.File.ReadAllText(Argomenti(0))
+        Testo.Text = IO.File.ReadAllText(Argomenti(0), System.Text.Encoding.Default)
 
         Dim Finestra As New Form
         Finestra.Text = Argomenti(0) & " - Notepad"

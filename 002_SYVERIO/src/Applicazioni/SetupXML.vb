@@ -31,6 +31,17 @@ Public Class SetupXML
   End Sub
 
   ''' <summary>
+  ''' An XPath literal for a section or key name. XPath has no escape for its quotes, so a name with
+  ''' apostrophes is put in double quotes, and one with both is joined with concat(), e.g. a'b"c
+  ''' gives concat('a', "'", 'b"c').
+  ''' </summary>
+  Private Shared Function LetteraleXPath(ByVal Nome As String) As String
+    If Not Nome.Contains("'") Then Return "'" & Nome & "'"
+    If Not Nome.Contains("""") Then Return """" & Nome & """"
+    Return "concat('" & Nome.Replace("'", "', ""'"", '") & "')"
+  End Function
+
+  ''' <summary>
   ''' Il nome del file di setup è quello dell'applicazione con '.XML' finale
   ''' </summary>
   ''' <param name="NomeApplicazione">Il nome dell'applicazione, completo del percorso</param>
@@ -49,7 +60,7 @@ Public Class SetupXML
   <System.ComponentModel.Description("Il nome del file di setup è come specificato")> _
   Public Sub New(ByVal NomeApplicazione As String, ByVal NomeFileConfigurazione As String)
     'se NomeFileConfigurazione ha il percorso, lo prendo in considerazione, altrimenti lo aggiungo da solo
-    If NomeFileConfigurazione.IndexOf("\") > 0 Then
+    If NomeFileConfigurazione.IndexOf("\") >= 0 Then
       _NomeFileConfigurazione = NomeFileConfigurazione
     Else
       Try
@@ -107,7 +118,7 @@ Public Class SetupXML
     If _xmlDoc IsNot Nothing Then
       ' Replacing the space with "[@" turns "section name" into a predicate, e.g. section "Db"
       ' gives "//section[@name='Db']".
-      xmlSectionRoot = _xmlDoc.SelectSingleNode("//" & TestoSezione.Replace(" ", "[@") & "='" & Sezione & "']")
+      xmlSectionRoot = _xmlDoc.SelectSingleNode("//" & TestoSezione.Replace(" ", "[@") & "=" & LetteraleXPath(Sezione) & "]")
     End If
 
     ' A missing section or key yields String.Empty, which cannot be told apart from a stored empty
@@ -115,7 +126,7 @@ Public Class SetupXML
     If xmlSectionRoot Is Nothing Then
       Return String.Empty
     Else
-      xmlNode = xmlSectionRoot.SelectSingleNode("descendant::" & TestoChiave.Replace(" ", "[@") & "='" & Chiave & "']")
+      xmlNode = xmlSectionRoot.SelectSingleNode("descendant::" & TestoChiave.Replace(" ", "[@") & "=" & LetteraleXPath(Chiave) & "]")
       If xmlNode Is Nothing Then
         Return String.Empty
       Else
@@ -166,7 +177,7 @@ Public Class SetupXML
     Dim ElementoSito As XmlElement
     Dim xe, xml As XmlNode
     Dim xa As XmlAttribute
-    xml = _xmlDoc.SelectSingleNode("//" & TestoSezione.Replace(" ", "[@") & "='" & Sezione & "']")
+    xml = _xmlDoc.SelectSingleNode("//" & TestoSezione.Replace(" ", "[@") & "=" & LetteraleXPath(Sezione) & "]")
     If xml Is Nothing Then
       Try
         xml = _xmlDoc.CreateNode(XmlNodeType.Element, TestoSezione.Split(" "c)(0), String.Empty)
@@ -181,7 +192,7 @@ Public Class SetupXML
     End If
     ' The descendant axis is rooted at this section, so the same key in different sections stays
     ' separate.
-    xe = xml.SelectSingleNode("descendant::" & TestoChiave.Replace(" ", "[@") & "='" & Chiave & "']")
+    xe = xml.SelectSingleNode("descendant::" & TestoChiave.Replace(" ", "[@") & "=" & LetteraleXPath(Chiave) & "]")
     If xe Is Nothing Then
       Try
         xe = _xmlDoc.CreateNode(XmlNodeType.Element, TestoChiave.Split(" "c)(0), String.Empty)
@@ -220,11 +231,11 @@ Public Class SetupXML
     Dim xe As XmlNode
     Dim xml As XmlNode = Nothing
     If _xmlDoc IsNot Nothing Then
-      xml = _xmlDoc.SelectSingleNode("//" & TestoSezione.Replace(" ", "[@") & "='" & Sezione & "']")
+      xml = _xmlDoc.SelectSingleNode("//" & TestoSezione.Replace(" ", "[@") & "=" & LetteraleXPath(Sezione) & "]")
     End If
     If xml IsNot Nothing Then
       Try
-        xe = xml.SelectSingleNode("descendant::" & TestoChiave.Replace(" ", "[@") & "='" & Chiave & "']")
+        xe = xml.SelectSingleNode("descendant::" & TestoChiave.Replace(" ", "[@") & "=" & LetteraleXPath(Chiave) & "]")
         If xe IsNot Nothing Then
           xml.RemoveChild(xe)
           ' The file is saved only when a key was removed. An emptied section stays in the

@@ -57,7 +57,7 @@ Public Class LogTestuale
                 vbTab & Testo)
     w.Close()
     If FileLen(m_Nome) >= m_MaxDimensione Then
-      Dim r As New IO.StreamReader(m_Nome, True)
+      Dim r As New IO.StreamReader(m_Nome, System.Text.Encoding.Default, True)
       ' Keep only the last half of the size limit. For example, a 100 KB limit gives 102400 bytes,
       ' so reading starts 51200 bytes before the end. The seek is done before any read so that
       ' ReadToEnd starts there.
@@ -69,7 +69,7 @@ Public Class LogTestuale
       ' (WriteLine's, Environment.NewLine) is dropped and the log resumes on a whole line. If there
       ' is none, IndexOf returns -1 and at most the first character is dropped.
       Contenuto = Right(Contenuto, Contenuto.Length - (Contenuto.IndexOf(Environment.NewLine) + Environment.NewLine.Length))
-      Dim wFinale As New IO.StreamWriter(m_Nome, True)
+      Dim wFinale As New IO.StreamWriter(m_Nome, True, System.Text.Encoding.Default)
       If m_Intestazione <> vbNullChar Then
         wFinale.WriteLine(m_Intestazione)
       End If
@@ -95,7 +95,7 @@ Public Class LogTestuale
       m_Visualizzatore = VisualizzatoreDiDefault
       Shell(m_Visualizzatore & " """ & m_Nome & """", AppWinStyle.NormalFocus)
     End Try
-    tVisulizzazione.Abort()
+    Threading.Thread.CurrentThread.Abort()
   End Sub
 
   Public Overrides Function ToString() As String
