@@ -20,9 +20,9 @@ Public Class frmDati
 
     ''' <summary>
     ''' Icon side in pixels. The bar step in Incrementa, Decrementa and VisualizzaGrafico depends on
-    ''' it, through DimesioneImmagine − 2.
+    ''' it, through DimensioneImmagine − 2.
     ''' </summary>
-    Private Const DimesioneImmagine As Byte = 16
+    Private Const DimensioneImmagine As Byte = 16
 
     '----------
     Public Sub LeggiTraduzione()
@@ -90,7 +90,7 @@ Public Class frmDati
             ' Each step is one bar: the 16-pixel icon has a 1-pixel border on both sides, leaving
             ' 14 rows, so 100 / 14 ≈ 7.14 % per row. The shown value falls one step every 40 ms,
             ' so it drops more slowly than it rises.
-            PercentualeCPUVisualizzataAttuale -= CSng(100 / (DimesioneImmagine - 2))
+            PercentualeCPUVisualizzataAttuale -= CSng(100 / (DimensioneImmagine - 2))
 
             'Imposta il punto di arresto del decremento
             PercentualeCPUVisualizzataAttuale = Math.Max(PercentualeCPUVisualizzataAttuale, 0)
@@ -116,7 +116,7 @@ Public Class frmDati
             ' Rises one 7.14 % bar every 10 ms. The loop stops at the first value past the target,
             ' so the icon can overshoot by up to one bar. For example, going from 0 to a target of
             ' 10 passes 7.14 and stops at 14.28. The next tick then decides the direction again.
-            PercentualeCPUVisualizzataAttuale += CSng(100 / (DimesioneImmagine - 2))
+            PercentualeCPUVisualizzataAttuale += CSng(100 / (DimensioneImmagine - 2))
 
             'Imposta il punto di arresto dell'incremento
             PercentualeCPUVisualizzataAttuale = Math.Min(PercentualeCPUVisualizzataAttuale, 100)
@@ -282,7 +282,7 @@ Public Class frmDati
         Dim CPUColoreDisIntegro As Color = Color.White
         Dim CPUFont As New Font("Tahoma", 6, FontStyle.Bold)
         Dim CPUBrush As Brush = Brushes.Black
-        Dim Img As New Drawing.Bitmap(DimesioneImmagine, DimesioneImmagine)
+        Dim Img As New Drawing.Bitmap(DimensioneImmagine, DimensioneImmagine)
         Dim g As Drawing.Graphics = Drawing.Graphics.FromImage(Img)
         g.DrawRectangle(CPUBordo, New Rectangle(0, 0, 15, 15))
 
@@ -296,7 +296,7 @@ Public Class frmDati
         g.FillRectangle(Sfumatura, AreaBarre)
 
         'Determina il numero di barre
-        Dim PercentualeBarre As Byte = Percentuale / (100 / (DimesioneImmagine - 2))
+        Dim PercentualeBarre As Byte = Percentuale / (100 / (DimensioneImmagine - 2))
 
         'Riquadri non carichi
         Dim PennelloDisIntegro As New SolidBrush(CPUColoreDisIntegro)

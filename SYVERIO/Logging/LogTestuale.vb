@@ -6,7 +6,7 @@ Namespace Logging
 <System.ComponentModel.Description("Logga su file di testo con data e orario di scrittura")> _
 Public Class LogTestuale
   Const VisualizzatoreDiDefault As String = "Notepad.exe"
-  Private tVisulizzazione As Threading.Thread
+  Private tVisualizzazione As Threading.Thread
 
 #Region "Propietà"
   Private m_Nome As String
@@ -81,9 +81,9 @@ Public Class LogTestuale
 
   <System.ComponentModel.Description("Visualizza il file di log")> _
   Public Sub Visualizza()
-    tVisulizzazione = New Threading.Thread(AddressOf Visualizzazione)
-    tVisulizzazione.Priority = Threading.ThreadPriority.BelowNormal
-    tVisulizzazione.Start()
+    tVisualizzazione = New Threading.Thread(AddressOf Visualizzazione)
+    tVisualizzazione.Priority = Threading.ThreadPriority.BelowNormal
+    tVisualizzazione.Start()
   End Sub
 
   Private Sub Visualizzazione()
