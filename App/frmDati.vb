@@ -276,32 +276,32 @@ Public Class frmDati
 
     Private Sub VisualizzaGrafico(ByVal Percentuale As Single, _
                                   ByVal TipoVisualizzazione As DatoDaVisualizzare)
-        Dim CPUBordo As Pen = Pens.Black
-        Dim CPUColoreIniziale As Color = Color.FromArgb(255, 255, 0, 0)
-        Dim CPUColoreFinale As Color = Color.FromArgb(255, 0, 255, 0)
-        Dim CPUColoreDisIntegro As Color = Color.White
-        Dim CPUFont As New Font("Tahoma", 6, FontStyle.Bold)
-        Dim CPUBrush As Brush = Brushes.Black
+        Dim IconaBordo As Pen = Pens.Black
+        Dim IconaColoreIniziale As Color = Color.FromArgb(255, 255, 0, 0)
+        Dim IconaColoreFinale As Color = Color.FromArgb(255, 0, 255, 0)
+        Dim IconaColoreDisIntegro As Color = Color.White
+        Dim IconaFont As New Font("Tahoma", 6, FontStyle.Bold)
+        Dim IconaBrush As Brush = Brushes.Black
         Dim Img As New Drawing.Bitmap(DimensioneImmagine, DimensioneImmagine)
         Dim g As Drawing.Graphics = Drawing.Graphics.FromImage(Img)
-        g.DrawRectangle(CPUBordo, New Rectangle(0, 0, 15, 15))
+        g.DrawRectangle(IconaBordo, New Rectangle(0, 0, 15, 15))
 
         ' The 14×14 area inside the border holds the bars. The unloaded top part is then painted
         ' white, 14 minus the bar count in height. For example, 50 % gives 7 coloured rows at the
         ' bottom.
         Dim AreaBarre As New Rectangle(1, 1, 14, 14)
         Dim Sfumatura As New Drawing2D.LinearGradientBrush(AreaBarre, _
-                                                            CPUColoreIniziale, CPUColoreFinale, _
+                                                            IconaColoreIniziale, IconaColoreFinale, _
                                                             Drawing2D.LinearGradientMode.Vertical)
         g.FillRectangle(Sfumatura, AreaBarre)
 
         'Determina il numero di barre
-        Dim PercentualeBarre As Byte = Percentuale / (100 / (DimensioneImmagine - 2))
+        Dim NumeroBarre As Byte = Percentuale / (100 / (DimensioneImmagine - 2))
 
         'Riquadri non carichi
-        Dim PennelloDisIntegro As New SolidBrush(CPUColoreDisIntegro)
+        Dim PennelloDisIntegro As New SolidBrush(IconaColoreDisIntegro)
         g.FillRectangle(PennelloDisIntegro, _
-                        New Rectangle(1, 1, 14, 14 - PercentualeBarre))
+                        New Rectangle(1, 1, 14, 14 - NumeroBarre))
 
         Dim Lettera As Char
         Select Case TipoVisualizzazione
@@ -311,7 +311,7 @@ Public Class frmDati
                 Lettera = "R"c
         End Select
         g.TextRenderingHint = TextRenderingHint.ClearTypeGridFit
-        g.DrawString(Lettera, CPUFont, CPUBrush, 1, Img.Height - CPUFont.GetHeight)
+        g.DrawString(Lettera, IconaFont, IconaBrush, 1, Img.Height - IconaFont.GetHeight)
         Dim IconHandle As IntPtr = Img.GetHicon()
         Select Case TipoVisualizzazione
             Case DatoDaVisualizzare.CPU
@@ -321,7 +321,7 @@ Public Class frmDati
         End Select
         DestroyIcon(IconHandle)
 
-        CPUFont.Dispose()
+        IconaFont.Dispose()
         Sfumatura.Dispose()
         PennelloDisIntegro.Dispose()
         Img.Dispose()

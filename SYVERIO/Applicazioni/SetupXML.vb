@@ -174,7 +174,7 @@ Public Class SetupXML
       End Try
     End If
 
-    Dim ElementoSito As XmlElement
+    Dim ElementoRadice As XmlElement
     Dim xe, xml As XmlNode
     Dim xa As XmlAttribute
     xml = _xmlDoc.SelectSingleNode("//" & TestoSezione.Replace(" ", "[@") & "=" & LetteraleXPath(Sezione) & "]")
@@ -184,8 +184,8 @@ Public Class SetupXML
         xa = _xmlDoc.CreateAttribute(TestoSezione.Split(" "c)(1))
         xa.Value = Sezione
         xml.Attributes.SetNamedItem(xa)
-        ElementoSito = _xmlDoc.DocumentElement()
-        ElementoSito.AppendChild(xml)
+        ElementoRadice = _xmlDoc.DocumentElement()
+        ElementoRadice.AppendChild(xml)
       Catch ex As Exception
         Logga(ex)
       End Try
